@@ -80,7 +80,7 @@ Public Class Form1
     End Sub
 
     Private Sub Form1_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
-        ' Only modes 0 to 2 save their list choice; other modes leave the INI value unchanged.
+        ' Only modes 0 to 3 save their list choice; other modes leave the INI value unchanged.
         Select Case cmb_wallpaper.SelectedIndex
 
             Case 0
@@ -89,7 +89,7 @@ Public Class Form1
             Case 1
                 Call ecrireINI(Fich_Config_INI, Utilisateur, "Choix_Choice", index_Fond)
 
-            Case 2
+            Case 2, 3
                 Call ecrireINI(Fich_Config_INI, Utilisateur, "Choix_Choice", index_Fond)
 
         End Select
@@ -348,9 +348,9 @@ Public Class Form1
                 .RootFolder = Environment.SpecialFolder.Desktop
                 .SelectedPath = Repertorie_Bing
                 If .ShowDialog = Windows.Forms.DialogResult.OK Then
-                    ' The trailing "\" is required because Repertorie_Bing is joined straight to
+                    ' The trailing separator is required because Repertorie_Bing is joined straight to
                     ' file names elsewhere.
-                    txt_dest.Text = Dia.SelectedPath & "\"
+                    txt_dest.Text = Dia.SelectedPath & Path.DirectorySeparatorChar
                     Repertorie_Bing = txt_dest.Text
                     Call ecrireINI(Fich_Config_INI, Utilisateur, "Destination", Repertorie_Bing)
                     Call Sauvegarder_Configuration(Repertorie_Bing)
@@ -558,7 +558,7 @@ Public Class Form1
 
 
                     End If
-                Case 1
+                Case 1, 3
                     index_Fond = cmb_Choice.SelectedIndex
                     ' Fich_Fond_JPG is updated even before startup ends, so the wallpaper code
                     ' sees the saved choice.
@@ -753,7 +753,7 @@ Public Class Form1
                 Case 1
                     Call ecrireINI(Fich_Config_INI, Utilisateur, "Choix_Choice", index_Fond)
 
-                Case 2
+                Case 2, 3
                     Call ecrireINI(Fich_Config_INI, Utilisateur, "Choix_Choice", index_Fond)
 
             End Select

@@ -9,14 +9,14 @@ Public Class Form3
         Try
 
             Dim Applifullname As String = Environment.GetCommandLineArgs()(0)
-            ' Everything before the last backslash of the launch path is the program folder; a
-            ' path without a backslash makes Substring throw, and the empty Catch below then skips
+            ' Everything before the last directory separator of the launch path is the program
+            ' folder; a path without one makes Substring throw, and the empty Catch below then skips
             ' the whole load.
-            exedir = Applifullname.Substring(0, Applifullname.LastIndexOf("\"c))
+            exedir = Applifullname.Substring(0, Applifullname.LastIndexOf(Path.DirectorySeparatorChar))
             Utilisateur = System.Environment.UserName
             Me.Visible = False
 
-            Fich_Config_INI = exedir + "\ZapBing.ini"
+            Fich_Config_INI = Path.Combine(exedir, "ZapBing.ini")
 
             ' Defaults are written only when the file is missing; no Country key is written, so
             ' the range check below decides the starting region.
@@ -84,7 +84,7 @@ Public Class Form3
             Dim rep_travail2 As String
             rep_travail2 = My.Computer.FileSystem.SpecialDirectories.Temp
             Dim repertoire2() As String
-            repertoire2 = Split(rep_travail2, "\")
+            repertoire2 = Split(rep_travail2, Path.DirectorySeparatorChar)
             Rep_IE_Temp_Perso = lireINI(Fich_Config_INI, Utilisateur, "Source")
             ' In VB a String compared with Nothing is also equal to "", so a missing or empty
             ' Source key both take the default.
@@ -95,11 +95,11 @@ Public Class Form3
                 ' "C:\Users\<user>\AppData\Local\Temp" gives
                 ' "C:\Users\<user>\AppData\Local\Microsoft\Windows\"; a Temp path with fewer than
                 ' three parts throws here.
-                Rep_IE_Temp_Perso = repertoire2(0) + "\" + repertoire2(1) + "\" + repertoire2(2) + "\AppData\Local\Microsoft\Windows\"
+                Rep_IE_Temp_Perso = Join({repertoire2(0), repertoire2(1), repertoire2(2), "AppData", "Local", "Microsoft", "Windows", ""}, Path.DirectorySeparatorChar)
                 If Directory.Exists(Rep_IE_Temp_Perso) Then
 
                 Else
-                    Rep_IE_Temp_Perso = repertoire2(0) + "\" + repertoire2(1) + "\" + repertoire2(2) + "\"
+                    Rep_IE_Temp_Perso = Join({repertoire2(0), repertoire2(1), repertoire2(2), ""}, Path.DirectorySeparatorChar)
                 End If
             End If
 
@@ -107,7 +107,7 @@ Public Class Form3
             Repertorie_Bing = lireINI(Fich_Config_INI, Utilisateur, "Destination")
 
             If Repertorie_Bing = Nothing Then
-                Repertorie_Bing = My.Computer.FileSystem.SpecialDirectories.MyPictures + "\ZapWallPaper\Pictures\Bing\"
+                Repertorie_Bing = Path.Combine(My.Computer.FileSystem.SpecialDirectories.MyPictures, "ZapWallPaper", "Pictures", "Bing") + Path.DirectorySeparatorChar
             End If
 
             If System.IO.Directory.Exists(Repertorie_Bing) Then
@@ -118,16 +118,16 @@ Public Class Form3
             End If
 
 
-            repfond = My.Computer.FileSystem.SpecialDirectories.MyPictures + "\ZapWallPaper"
+            repfond = Path.Combine(My.Computer.FileSystem.SpecialDirectories.MyPictures, "ZapWallPaper")
             Creation_repertoire(repfond)
 
-            repfond_TMP = repfond + "\Temp\ZapBing\"
+            repfond_TMP = Path.Combine(repfond, "Temp", "ZapBing") + Path.DirectorySeparatorChar
             Creation_repertoire(repfond_TMP)
 
             ' Per-user files beside the executable, e.g. ZapBing-<user>.xml and
             ' ZapBing-<user>-Random.xml.
-            Fich_Config = exedir + "\ZapBing" + "-" + Environment.UserName + ".xml"
-            Fich_Config_XML = exedir + "\" + System.IO.Path.GetFileNameWithoutExtension(Fich_Config) + "-Random" + ".xml"
+            Fich_Config = Path.Combine(exedir, "ZapBing" + "-" + Environment.UserName + ".xml")
+            Fich_Config_XML = Path.Combine(exedir, System.IO.Path.GetFileNameWithoutExtension(Fich_Config) + "-Random" + ".xml")
 
 
             Sauvegarder_Configuration(Repertorie_Bing)

@@ -89,7 +89,7 @@ Module ImageMagick
             If b_change_fond_ecran_update Then
                 Dim aProcess = New Process()
                 aProcess.StartInfo.WindowStyle = ProcessWindowStyle.Hidden
-                aProcess.StartInfo.FileName = exedir + "\convert.exe"
+                aProcess.StartInfo.FileName = Path.Combine(exedir, "convert.exe")
                 aProcess.StartInfo.Arguments = arguments
                 aProcess.Start()
                 ' Priority can only be set once the process exists, hence after Start.
@@ -102,7 +102,7 @@ Module ImageMagick
                 ' depend on each other.
                 nb_change_fond_ecran = nb_change_fond_ecran + 1
                 ReDim Preserve change_fond_ecran(nb_change_fond_ecran)
-                change_fond_ecran(nb_change_fond_ecran).prog = exedir + "\convert.exe"
+                change_fond_ecran(nb_change_fond_ecran).prog = Path.Combine(exedir, "convert.exe")
                 change_fond_ecran(nb_change_fond_ecran).arguments = arguments
             End If
         Catch ex As Exception
@@ -115,7 +115,7 @@ Module ImageMagick
             If b_change_fond_ecran_update Then
                 Dim aProcess = New Process()
                 aProcess.StartInfo.WindowStyle = ProcessWindowStyle.Hidden
-                aProcess.StartInfo.FileName = exedir + "\composite.exe"
+                aProcess.StartInfo.FileName = Path.Combine(exedir, "composite.exe")
                 aProcess.StartInfo.Arguments = arguments
                 aProcess.Start()
                 aProcess.PriorityClass = ProcessPriorityClass.Idle
@@ -124,7 +124,7 @@ Module ImageMagick
             Else
                 nb_change_fond_ecran = nb_change_fond_ecran + 1
                 ReDim Preserve change_fond_ecran(nb_change_fond_ecran)
-                change_fond_ecran(nb_change_fond_ecran).prog = exedir + "\composite.exe"
+                change_fond_ecran(nb_change_fond_ecran).prog = Path.Combine(exedir, "composite.exe")
                 change_fond_ecran(nb_change_fond_ecran).arguments = arguments
             End If
         Catch ex As Exception
@@ -137,7 +137,7 @@ Module ImageMagick
             If b_change_fond_ecran_update Then
                 Dim aProcess = New Process()
                 aProcess.StartInfo.WindowStyle = ProcessWindowStyle.Hidden
-                aProcess.StartInfo.FileName = exedir + "\mogrify.exe"
+                aProcess.StartInfo.FileName = Path.Combine(exedir, "mogrify.exe")
                 aProcess.StartInfo.Arguments = arguments
                 aProcess.Start()
                 aProcess.PriorityClass = ProcessPriorityClass.Idle
@@ -146,7 +146,7 @@ Module ImageMagick
             Else
                 nb_change_fond_ecran = nb_change_fond_ecran + 1
                 ReDim Preserve change_fond_ecran(nb_change_fond_ecran)
-                change_fond_ecran(nb_change_fond_ecran).prog = exedir + "\mogrify.exe"
+                change_fond_ecran(nb_change_fond_ecran).prog = Path.Combine(exedir, "mogrify.exe")
                 change_fond_ecran(nb_change_fond_ecran).arguments = arguments
             End If
         Catch ex As Exception
@@ -155,21 +155,21 @@ Module ImageMagick
     End Sub
 
     Public Sub Image_resize(Source_path As String, W As Integer, H As Integer, DestinationPath As String)
-        image_convert("""" & Source_path & """ -resize " & W & "x" & H & " """ & DestinationPath)
+        image_convert("""" & Source_path & """ -resize " & W & "x" & H & " """ & DestinationPath & """")
     End Sub
     Public Sub Masque_Noir(W As String, H As String)
-        image_convert("-size " & W & "x" & H & " xc:black """ & repfond_TMP & "MASK_noir.jpg")
+        image_convert("-size " & W & "x" & H & " xc:black """ & repfond_TMP & "MASK_noir.jpg""")
 
     End Sub
 
     'Effet polaroid avec le nom du fichier
     Public Sub Polaroid_image(Source_path As String, Destination_path As String, Fichier_source As String)
-        image_convert("-caption """ & Fichier_source & """ """ & Source_path & """ -gravity center -background xc:transparent +polaroid """ & Destination_path)
+        image_convert("-caption """ & Fichier_source & """ """ & Source_path & """ -gravity center -background xc:transparent +polaroid """ & Destination_path & """")
     End Sub
 
     'Effet polaroid pour la pile
     Public Sub Pile_image(Source_path As String, Destination_path As String)
-        image_convert("-caption """ & Nom_pile & """ """ & Source_path & """ -gravity center -background xc:transparent +polaroid """ & Destination_path)
+        image_convert("-caption """ & Nom_pile & """ """ & Source_path & """ -gravity center -background xc:transparent +polaroid """ & Destination_path & """")
     End Sub
     'Changer la taille de l'image pour l'ajuster au bureau
     Public Sub Redimentionner_Image_finale(ByVal path_source As String, ByVal path_destination As String)
@@ -177,7 +177,7 @@ Module ImageMagick
             ' Assigning to Integer rounds; 1920x1080 gives 1280x720.
             Dim L As Integer = desktopW / 1.5
             Dim H As Integer = desktopH / 1.5
-            image_convert("""" & path_source & """ -resize " & L & "x" & H & " """ & path_destination)
+            image_convert("""" & path_source & """ -resize " & L & "x" & H & " """ & path_destination & """")
         Catch ex As Exception
 
         End Try
@@ -189,7 +189,7 @@ Module ImageMagick
             ' 1920x1080 gives 640x360.
             Dim L As Integer = desktopW / 3
             Dim H As Integer = desktopH / 3
-            image_convert("""" & path_source & """ -resize " & L & "x" & H & " """ & path_destination)
+            image_convert("""" & path_source & """ -resize " & L & "x" & H & " """ & path_destination & """")
         Catch ex As Exception
 
         End Try
@@ -244,7 +244,7 @@ Module ImageMagick
         ' Fond-resize.jpg is written immediately while the composite below may be queued. Any call
         ' that rewrites it before the queue runs changes what this composite uses.
         Image_Fond_seule(Image_Fond, Photo_resize)
-        image_composite("-gravity center """ & Source_path & """ """ & Photo_resize & """ """ & Destination_path)
+        image_composite("-gravity center """ & Source_path & """ """ & Photo_resize & """ """ & Destination_path & """")
     End Sub
 
     Public Sub Image_Fond_Photo_XY(Source_path As String, Destination_path As String, Image_Fond As String)
@@ -288,11 +288,10 @@ Module ImageMagick
                     yy = "+" & (Xr.Next(25, 75) + Int(desktopH / 1.75 - desktopH / 4))
             End Select
 
-            image_composite("-geometry " & xx & yy & " """ & Source_path & """ """ & Image_Fond & """ """ & Destination_path)
-            ' After nine placements the next spot is picked at random from 0 to 7, so 8 is no
-            ' longer chosen.
+            image_composite("-geometry " & xx & yy & " """ & Source_path & """ """ & Image_Fond & """ """ & Destination_path & """")
+            ' After nine placements the next spot is picked at random from 0 to 8.
             If nb_pile_all > 8 Then
-                nb_pile = Xr.Next(0, 8)
+                nb_pile = Xr.Next(0, 9)
             Else
                 nb_pile_all = nb_pile_all + 1
                 nb_pile = nb_pile + 1
@@ -330,9 +329,9 @@ Module ImageMagick
             ' The folder name is the screen ratio to two decimals: 1920x1080 gives 1.78 and
             ' 1280x1024 gives 1.25. Str always uses a dot and puts a leading space before positive
             ' numbers, which Replace removes.
-            ScrapFolder = My.Computer.FileSystem.SpecialDirectories.MyPictures & "\ZapWallPaper\Scrapbooking\1\" & Replace(Str(F), " ", "") & "\" '-05-10-2013-
+            ScrapFolder = Path.Combine(My.Computer.FileSystem.SpecialDirectories.MyPictures, "ZapWallPaper", "Scrapbooking", "1", Replace(Str(F), " ", "")) & Path.DirectorySeparatorChar '-05-10-2013-
             Creation_repertoire(ScrapFolder)
-            ScrapFolder_perso = My.Computer.FileSystem.SpecialDirectories.MyPictures & "\ZapWallPaper\Scrapbooking\2\" & Replace(Str(F), " ", "") & "\" '-4-10-2013-
+            ScrapFolder_perso = Path.Combine(My.Computer.FileSystem.SpecialDirectories.MyPictures, "ZapWallPaper", "Scrapbooking", "2", Replace(Str(F), " ", "")) & Path.DirectorySeparatorChar '-4-10-2013-
             Creation_repertoire(ScrapFolder_perso)
         Catch ex As Exception
 
@@ -370,7 +369,7 @@ Module ImageMagick
             For Each fo In System.IO.Directory.GetFiles(ipath, ext, searchoption)
                 ' A settings file without a GIF of the same name is deleted from disk, not just
                 ' skipped.
-                If System.IO.File.Exists(System.IO.Path.GetDirectoryName(fo) & "\" & System.IO.Path.GetFileNameWithoutExtension(fo) & ".gif") Then
+                If System.IO.File.Exists(System.IO.Path.GetDirectoryName(fo) & Path.DirectorySeparatorChar & System.IO.Path.GetFileNameWithoutExtension(fo) & ".gif") Then
                     ff = fo
                     ' InStr tests the full path, folders included, ignoring case. Files without
                     ' "Bing" in it stay on disk but are not listed.
@@ -382,7 +381,7 @@ Module ImageMagick
                             Scraps(NB_Scrap).enable = lireINI(ff, "Scrap", "E")
                             Scraps(NB_Scrap).Nom = lireINI(ff, "Scrap", "N")
                             Scraps(NB_Scrap).Nom_cmb = t & lireINI(ff, "Scrap", "N")
-                            Scraps(NB_Scrap).Repertoire = System.IO.Path.GetDirectoryName(fo) & "\"
+                            Scraps(NB_Scrap).Repertoire = System.IO.Path.GetDirectoryName(fo) & Path.DirectorySeparatorChar
                             Scraps(NB_Scrap).Repertoire_Photo = lireINI(ff, "Scrap", "R")
                             ' A photo folder that no longer exists is cleared both in memory and
                             ' in the settings file.
@@ -406,7 +405,7 @@ Module ImageMagick
                         End If
                     End If
                 Else
-                    Kill(System.IO.Path.GetDirectoryName(fo) & "\" & System.IO.Path.GetFileNameWithoutExtension(fo) & ".ini")
+                    Kill(System.IO.Path.GetDirectoryName(fo) & Path.DirectorySeparatorChar & System.IO.Path.GetFileNameWithoutExtension(fo) & ".ini")
                 End If
             Next
         Catch ex As Exception
@@ -456,7 +455,7 @@ Module ImageMagick
             Masque_Noir(desktopW, desktopH)
             ' The photo is fitted inside X x Y keeping its aspect ratio, then padded around the
             ' center to exactly L x H.
-            image_convert("""" & Source_path & """ -resize " & X & "x" & Y & " -gravity center -extent " & L & "x" & H & " """ & Destination_path)
+            image_convert("""" & Source_path & """ -resize " & X & "x" & Y & " -gravity center -extent " & L & "x" & H & " """ & Destination_path & """")
             ' X and Y in the settings are in design pixels, and dividing by the same scale maps
             ' them to the screen. For example, X=600 with scale 1.25 gives 480.
             W = (Scraps(num).Larg) / desktopW
@@ -478,8 +477,8 @@ Module ImageMagick
             End If
             ' Order matters when queued. The slot is placed on the screen-sized black mask and the
             ' result replaces Destination_path. Only then is the frame laid over it.
-            image_composite("-geometry " & xx & yy & " """ & Destination_path & """ """ & repfond_TMP & "MASK_noir.jpg"" """ & Destination_path)
-            image_composite("""" & Photo_resize & """ """ & Destination_path & """ """ & Destination_path)
+            image_composite("-geometry " & xx & yy & " """ & Destination_path & """ """ & repfond_TMP & "MASK_noir.jpg"" """ & Destination_path & """")
+            image_composite("""" & Photo_resize & """ """ & Destination_path & """ """ & Destination_path & """")
         Catch ex As Exception
 
         End Try
@@ -504,7 +503,7 @@ Module ImageMagick
             NB_Fond = 0
             ' Slot 0 stays empty; files go in 1..NB_Fond and are searched in every subfolder.
             ReDim Fond(NB_Fond)
-            Charger_fond_Repertoire(My.Computer.FileSystem.SpecialDirectories.MyPictures & "\ZapWallPaper\Wallpapers\")
+            Charger_fond_Repertoire(Path.Combine(My.Computer.FileSystem.SpecialDirectories.MyPictures, "ZapWallPaper", "Wallpapers") & Path.DirectorySeparatorChar)
 
         Catch ex As Exception
 

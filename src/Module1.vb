@@ -37,7 +37,8 @@ Module Module1
     ''' </summary>
     Public fichier() As String
     ''' <summary>
-    ''' t_rnd holds t_max + 1 shuffled values, and t_rnd_index is the current read position in it.
+    ''' t_rnd holds t_max + 1 values, 0 and then 1 to t_max shuffled, and t_rnd_index is the current
+    ''' read position in it.
     ''' </summary>
     Public t_rnd() As Integer
     Public t_rnd_index As Integer
@@ -317,9 +318,11 @@ String) As Integer
         Dim ret As Int32
 
         Dim retval As String
-        Dim Default_value As String = Nothing
+        ' Empty rather than Nothing: Declare passes its strings by reference, which Mono cannot
+        ' marshal for Nothing.
+        Dim Default_value As String = ""
         Try
-            ' A 32768-character buffer is used. With a Nothing default, a missing key returns an
+            ' A 32768-character buffer is used. With an empty default, a missing key returns an
             ' empty string.
             Dim s As New StringBuilder(32768)
             ret = GetPrivateProfileString(Entete, Variable, Default_value, s, 32768, fichier)
@@ -437,7 +440,7 @@ String) As Integer
         Try
             If nb_images > 0 Then
                 'Modification Wallpaper
-                Creation_repertoire(My.Computer.FileSystem.SpecialDirectories.MyPictures & "\ZapWallPaper\")
+                Creation_repertoire(IO.Path.Combine(My.Computer.FileSystem.SpecialDirectories.MyPictures, "ZapWallPaper"))
                 SetWallpaper(Rand)
 
             End If
@@ -493,9 +496,9 @@ String) As Integer
                             End If
                         Else
                             If NB_Fond > 0 Then
-                                ' Next(1, NB_Fond) yields 1 to NB_Fond - 1. When NB_Fond is 0,
+                                ' Next(1, NB_Fond + 1) yields 1 to NB_Fond. When NB_Fond is 0,
                                 ' Fich_Fond_JPG keeps its earlier value.
-                                Fich_Fond_JPG = Fond(myRandom.Next(1, NB_Fond))
+                                Fich_Fond_JPG = Fond(myRandom.Next(1, NB_Fond + 1))
                             End If
                             If IO.File.Exists(Fich_Fond_JPG) Then
                                 Image_Fond_Photo(Image_Bing_Temp, Image_Bing_wallpaper, Fich_Fond_JPG)
@@ -581,7 +584,7 @@ String) As Integer
                             End If
                         Else
                             If NB_Fond > 0 Then
-                                Fich_Fond_JPG = Fond(myRandom.Next(1, NB_Fond))
+                                Fich_Fond_JPG = Fond(myRandom.Next(1, NB_Fond + 1))
                             End If
                             If IO.File.Exists(Fich_Fond_JPG) Then
                                 Image_Fond_Photo(Image_Bing_Temp, Image_Bing_wallpaper, Fich_Fond_JPG)
@@ -594,10 +597,10 @@ String) As Integer
                         InitializePictureBox(Image_Bing_Source, Image_Bing_wallpaper)
                     Case 0 'wallpaper standard
                         ' NB_Scrap above 0 uses a scrap layout, and index_Scrap of 0 picks one at
-                        ' random from 1 to NB_Scrap - 1.
+                        ' random from 1 to NB_Scrap.
                         If NB_Scrap > 0 Then
                             If index_Scrap = 0 Then
-                                Wallpaper_Scrap(Image_Bing_Source, Image_Bing_wallpaper, myRandom.Next(1, NB_Scrap))
+                                Wallpaper_Scrap(Image_Bing_Source, Image_Bing_wallpaper, myRandom.Next(1, NB_Scrap + 1))
                             Else
                                 Wallpaper_Scrap(Image_Bing_Source, Image_Bing_wallpaper, index_Scrap)
                             End If
@@ -899,10 +902,10 @@ String) As Integer
 
 #Region "Random"
     ''' <summary>
-    ''' Builds a shuffled order of the values 0 to nb in t_rnd (nb + 1 entries). Each pass draws one
-    ''' value from the remaining pool, shifts the rest left to close the gap, then shrinks the pool
-    ''' by one so no value is drawn twice. For example, nb = 3 gives four entries, a mix of 0, 1, 2
-    ''' and 3.
+    ''' Builds a shuffled order of the catalogue numbers 1 to nb in t_rnd(1..nb), the positions that
+    ''' Rand reads; t_rnd(0) stays 0. Each pass draws one value from the rest of the pool, shifts the
+    ''' rest left to close the gap, then shrinks the pool by one so no value is drawn twice. For
+    ''' example, nb = 3 gives 0 followed by a mix of 1, 2 and 3.
     ''' </summary>
     Private Sub Generer_tableau_Aleatoire(ByVal nb As Integer)
         Try
@@ -924,17 +927,16 @@ String) As Integer
             'nb index max
             t_max_temp = t_max
 
-            For i = 0 To t_max
-                ' Random.Next excludes its upper bound, so j stays below t_max_temp. On the last
-                ' pass Next(0, 0) returns 0.
-                j = Rand_temp.Next(0, t_max_temp)
+            For i = 1 To t_max
+                ' Random.Next excludes its upper bound, so j runs from 1 to t_max_temp: slot 0,
+                ' holding 0, is never drawn.
+                j = Rand_temp.Next(1, t_max_temp + 1)
                 t_rnd(i) = Tableau_temp(j)
                 For k = j To t_max_temp - 1
                     Tableau_temp(k) = Tableau_temp(k + 1)
                 Next
                 t_max_temp = t_max_temp - 1
-                ' When the pool is used up t_max_temp reaches -1, and ReDim to -1 leaves an empty
-                ' array rather than failing.
+                ' When the pool is used up t_max_temp reaches 0, leaving only slot 0.
                 ReDim Preserve Tableau_temp(t_max_temp)
             Next
             'Index ordonée des Img Rand
