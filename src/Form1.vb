@@ -215,12 +215,12 @@ Public Class Form1
                 ' Only files whose full path contains "temp" (any case) are candidates.
                 If InStr(s, "temp", CompareMethod.Text) Then
                     PB_reel.Visible = False
-                    ' With AutoSize the hidden PictureBox takes the image's real size, which is
-                    ' then read back as its Width and Height.
+                    ' The image's real size is read from the image itself: a hidden AutoSize
+                    ' PictureBox does not take it on every host (Mono's stays as designed).
                     PB_reel.SizeMode = PictureBoxSizeMode.AutoSize
                     PB_reel.Image = System.Drawing.Bitmap.FromFile(s)
-                    nWidth = PB_reel.Width
-                    nHeight = PB_reel.Height
+                    nWidth = PB_reel.Image.Width
+                    nHeight = PB_reel.Image.Height
 
                     ' Smaller cache images are ignored; only pictures at least 958 x 512 count.
                     If nWidth >= 958 And nHeight >= 512 Then

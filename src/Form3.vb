@@ -123,6 +123,10 @@ Public Class Form3
 
             repfond_TMP = Path.Combine(repfond, "Temp", "ZapBing") + Path.DirectorySeparatorChar
             Creation_repertoire(repfond_TMP)
+            ' The black mask at the screen's size, which every mode falls back on, made now.
+            b_change_fond_ecran_update = True
+            Masque_Noir(desktopW, desktopH)
+            b_change_fond_ecran_update = False
 
             ' Per-user files beside the executable, e.g. ZapBing-<user>.xml and
             ' ZapBing-<user>-Random.xml.

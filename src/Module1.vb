@@ -679,13 +679,13 @@ String) As Integer
     Private Sub InitializePictureBox(ByVal FichierSource As String, ByVal FichierDestination As String)
         Try
             Form6.PictureBox1.Visible = False
-            ' AutoSize makes PictureBox1 take the image's pixel size, so its Width and Height
-            ' below are the source dimensions.
+            ' The source dimensions are read from the image itself: a hidden AutoSize PictureBox
+            ' does not take the image's pixel size on every host (Mono's stays as designed).
             Form6.PictureBox1.SizeMode = PictureBoxSizeMode.AutoSize
             Form6.PictureBox1.Image = Image.FromFile(FichierSource)
             'largeur et hauteur des images Imagesource
-            Dim imagesourcelargeur As Integer = Form6.PictureBox1.Width
-            Dim imagesourcehauteur As Integer = Form6.PictureBox1.Height
+            Dim imagesourcelargeur As Integer = Form6.PictureBox1.Image.Width
+            Dim imagesourcehauteur As Integer = Form6.PictureBox1.Image.Height
             'largeur et hauteur des images finales
             Dim imagefinalelargeur As Integer
             Dim imagefinalehauteur As Integer
