@@ -320,6 +320,7 @@ Public Class Form1
     Private Sub CB_Bing_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CB_Bing.SelectedIndexChanged
         Try
             index_Adresse_Bing = CB_Bing.SelectedIndex
+            Call ecrireINI(Fich_Config_INI, Utilisateur, "Country", index_Adresse_Bing)
             ' The indexes follow the designer list: Default, Deutsch, Autralia, French, Japan.
             ' Index 0, and -1 when nothing is selected, fall to the US address.
             Select Case index_Adresse_Bing
