@@ -158,7 +158,9 @@ Module ImageMagick
         image_convert("""" & Source_path & """ -resize " & W & "x" & H & " """ & DestinationPath & """")
     End Sub
     Public Sub Masque_Noir(W As String, H As String)
-        image_convert("-size " & W & "x" & H & " xc:black """ & repfond_TMP & "MASK_noir.jpg""")
+        ' Written in colour: composite keeps the type of its base picture, and on a greyscale mask
+        ' the photo laid on it would turn grey.
+        image_convert("-size " & W & "x" & H & " xc:black -type TrueColor """ & repfond_TMP & "MASK_noir.jpg""")
 
     End Sub
 
