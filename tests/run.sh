@@ -19,5 +19,5 @@ counts=$(grep -m1 -o '<test-run [^>]*' "$HOME/TestResult.xml" 2>/dev/null || tru
 passed=$(echo "$counts" | grep -o ' passed="[0-9]*"' | tr -dc 0-9)
 failed=$(echo "$counts" | grep -o ' failed="[0-9]*"' | tr -dc 0-9)
 echo "${passed:-0} passed, ${failed:-0} failed"
-rm -rf "$HOME"
+[ -n "${KEEP_HOME:-}" ] || rm -rf "$HOME"
 exit $status

@@ -111,11 +111,30 @@ Module Harness
         End Using
     End Sub
 
-    ''' <summary>A scrap layout: its settings file and its frame picture.</summary>
+    ''' <summary>A scrap layout: its settings file and its frame, with a hole where the photo shows.</summary>
     Sub MakeLayout(ByVal Name As String, ByVal Settings As String)
-        MakePicture(Path.Combine(Layouts, Name & ".gif"), 240, 135, Color.White)
+        Directory.CreateDirectory(Layouts)
+        Process.Start(Path.Combine(ProgramFolder, "convert.exe"), "-size 240x135 xc:orchid -alpha set -region 120x67+60+34 -alpha transparent """ & Path.Combine(Layouts, Name & ".gif") & """").WaitForExit()
         File.WriteAllText(Path.Combine(Layouts, Name & ".ini"), "[Scrap]" & vbCrLf & Settings.Replace(";", vbCrLf) & vbCrLf)
     End Sub
+
+    ''' <summary>Today's picture fetched as the check button does it, to its end.</summary>
+    Sub Fetch()
+        Settings.btn_bing.PerformClick()
+        Dim Until As Date = Now.AddSeconds(10)
+        Do
+            Pump(100)
+        Loop While Tray.Timer_bing.Enabled And Now < Until
+    End Sub
+
+    ''' <summary>What the X desktop (the root window) shows at X, Y, with the settings window moved to the bottom right.</summary>
+    Function DesktopPixel(ByVal X As Integer, ByVal Y As Integer) As Color
+        Settings.Location = New Point(1350, 560)
+        Pump(200)
+        Dim Shot As String = Path.Combine(Work, "desktop.png")
+        Process.Start("import", "-window root """ & Shot & """").WaitForExit()
+        Return Pixel(Shot, X, Y)
+    End Function
 
     Function Pixel(ByVal FilePath As String, ByVal X As Integer, ByVal Y As Integer) As Color
         Using b As New Bitmap(FilePath)

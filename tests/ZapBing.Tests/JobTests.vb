@@ -157,4 +157,138 @@ Public Class JobTests
         Assert.AreEqual("0", IniValue("Choix_Choice"))
     End Sub
 
+    ''' <summary>Points of a 1920x1080 desktop inside the photo in every mode, and inside the first photo of a stack wherever spot 0 puts it.</summary>
+    ReadOnly Photo As New Point(880, 464), StackPhoto As New Point(830, 570)
+
+    ''' <summary>Job 5: the check button loads the page, then the French picture of the cache is kept, shown, catalogued and made the wallpaper.</summary>
+    <Test>
+    Public Sub FetchBingPicture_FromTheCache()
+        Clean()
+        MakePicture(Path.Combine(Cache, "Forest_FR-FR1234_1920x1080[1].jpg"), 1920, 1080, Color.ForestGreen)
+        MakePicture(Path.Combine(Cache, "Lake_DE-DE55_1920x1080[1].jpg"), 1920, 1080, Color.Navy)
+        MakePicture(Path.Combine(Cache, "Small_FR-FR9_400x300[1].jpg"), 400, 300, Color.Pink)
+        Start()
+        Settings.CB_Bing.SelectedIndex = 3
+        Settings.btn_bing.PerformClick()
+        Assert.AreEqual(Langue(12), Settings.TSSL_Timer.Text)
+        Pump(2500)
+        Assert.That(Settings.TSP_Timer.Value > 1)
+        Fetch()
+        Dim Kept As String = Pictures & "1234_1920x1080.jpg"
+        CollectionAssert.AreEqual({Kept}, Directory.GetFiles(Pictures))
+        CollectionAssert.AreEqual({Kept}, Catalogue())
+        Assert.That(Near(CType(Settings.PB_Bing.Image, Bitmap).GetPixel(960, 540), Color.ForestGreen))
+        Assert.AreEqual({"Terminé", "0"}, {Settings.TSSL_Timer.Text, CStr(Settings.TSP_Timer.Value)})
+        Assert.AreEqual(New Size(1920, 1080), SizeOf(Path.Combine(Work, "WallPaper.bmp")))
+        Assert.That(Near(DesktopPixel(Photo.X, Photo.Y), Color.ForestGreen))
+        Assert.That(IconIs(Res.ZapBing_Bleu))
+    End Sub
+
+    ''' <summary>Job 6: the change button composes the picture in each mode and makes it the desktop; with Random on, each catalogued picture in turn.</summary>
+    <Test>
+    Public Sub ChangeWallpaper_EachMode()
+        Clean()
+        MakePicture(Pictures & "rouge.jpg", 64, 36, Color.Red)
+        MakePicture(Path.Combine(Cache, "Forest_FR-FR1234_1920x1080[1].jpg"), 1920, 1080, Color.ForestGreen)
+        MakePicture(Path.Combine(Backgrounds, "Or.jpg"), 160, 90, Color.Gold)
+        MakeLayout("Bing-Cadre", "E=1;N=Cadre;W=2400;H=1350;P=1000;X=600;Y=300")
+        Start()
+        Settings.CB_Bing.SelectedIndex = 3
+        Fetch()
+        Dim Wallpaper As String = Path.Combine(Work, "WallPaper.jpg")
+        ' The photo shows in the frame's hole, on the background, in the stack, centred and full
+        ' screen; the corner shows the frame, the background, black, the background, the photo.
+        Dim Corner() As Color = {Color.Orchid, Color.Gold, Color.Black, Color.Gold, Color.ForestGreen}
+        For Mode = 0 To 4
+            Settings.cmb_wallpaper.SelectedIndex = Mode
+            File.Delete(Wallpaper)
+            UserClick(Settings.btn_change_wallpaper)
+            Dim Inside As Point = If(Mode = 2, StackPhoto, Photo)
+            Assert.AreEqual(New Size(1920, 1080), SizeOf(Wallpaper), "mode " & Mode)
+            Assert.That(Near(Pixel(Wallpaper, 5, 5), Corner(Mode)), "corner, mode " & Mode)
+            Assert.That(Near(Pixel(Wallpaper, Inside.X, Inside.Y), Color.ForestGreen), "photo, mode " & Mode)
+            Assert.That(Near(DesktopPixel(Inside.X, Inside.Y), Color.ForestGreen), "desktop, mode " & Mode)
+            Assert.That(IconIs(Res.ZapBing_Bleu) And Settings.btn_change_wallpaper.Enabled)
+        Next
+        UserClick(Settings.chk_random)
+        Dim Shown As New List(Of Boolean)
+        For i = 1 To 2
+            UserClick(Settings.btn_change_wallpaper)
+            Shown.Add(Near(Pixel(Wallpaper, Photo.X, Photo.Y), Color.Red))
+        Next
+        CollectionAssert.AreEquivalent({True, False}, Shown)
+        Assert.That(IconIs(Res.ZapBing_Vert))
+    End Sub
+
+    ''' <summary>Job 7: with Random on, the timer queues the steps, runs one every sixth second and applies the wallpaper after the last.</summary>
+    <Test>
+    Public Sub Rotation_QueuedStepsThenApplied()
+        Clean()
+        MakePicture(Pictures & "a.jpg", 64, 36, Color.Red)
+        Start()
+        UserClick(Settings.chk_random)
+        Settings.cmb_wallpaper.SelectedIndex = 3
+        Dim Bmp As String = Path.Combine(Work, "WallPaper.bmp")
+        t_wallpaper = Wallpaper_Time * 60
+        Tray.Timer_Wallpaper.Enabled = True
+        Pump(1500)
+        Dim Counts As New List(Of Integer)
+        Dim Until As Date = Now.AddSeconds(25)
+        Do
+            If Not Counts.Contains(nb_change_fond_ecran) Then
+                Counts.Add(nb_change_fond_ecran)
+                Assert.AreEqual(nb_change_fond_ecran = 0, File.Exists(Bmp), "steps left " & nb_change_fond_ecran)
+            End If
+            Pump(500)
+        Loop While nb_change_fond_ecran > 0 And Now < Until
+        Counts.Add(nb_change_fond_ecran)
+        CollectionAssert.AreEqual({3, 2, 1, 0}, Counts.Distinct())
+        Assert.That(File.Exists(Bmp))
+        Assert.That(Near(DesktopPixel(Photo.X, Photo.Y), Color.Red))
+        Assert.That(IconIs(Res.ZapBing_Vert))
+    End Sub
+
+    ''' <summary>Job 8: in stack mode with Random on, Cancel starts a new stack with one photo.</summary>
+    <Test>
+    Public Sub RebuildStack_CancelStartsWithOne()
+        Clean()
+        MakePicture(Pictures & "a.jpg", 64, 36, Color.Red)
+        Start()
+        UserClick(Settings.chk_random)
+        Settings.cmb_wallpaper.SelectedIndex = 2
+        nb_pile = 5 : nb_pile_all = 5
+        Answer(DialogResult.Cancel)
+        UserClick(Settings.btn_change_wallpaper)
+        Assert.AreEqual({1, 1}, {nb_pile, nb_pile_all})
+        Dim Wallpaper As String = Path.Combine(Work, "WallPaper.jpg")
+        Assert.That(Near(Pixel(Wallpaper, 5, 5), Color.Black) And Near(Pixel(Wallpaper, 1900, 1060), Color.Black))
+        Assert.That(Near(Pixel(Wallpaper, StackPhoto.X, StackPhoto.Y), Color.Red))
+    End Sub
+
+    ''' <summary>Job 9: a picked layout or background shows in the preview, is used by the next wallpaper and saved.</summary>
+    <Test>
+    Public Sub ChoiceList_PreviewUseAndSave()
+        Clean()
+        MakePicture(Pictures & "a.jpg", 64, 36, Color.Red)
+        MakePicture(Path.Combine(Backgrounds, "1.jpg"), 160, 90, Color.Gold)
+        MakePicture(Path.Combine(Backgrounds, "2.jpg"), 160, 90, Color.Navy)
+        MakeLayout("Bing-Cadre", "E=1;N=Cadre;W=1920;H=1080;P=800;X=400;Y=200")
+        Start()
+        Fetch()
+        UserClick(Settings.chk_random)
+        Settings.cmb_Choice.SelectedIndex = 1
+        Assert.AreEqual({"Aléatoire", "1: Cadre"}, {Settings.cmb_Choice.Items(0), Settings.cmb_Choice.Items(1)})
+        Assert.That(Near(CType(Settings.PB_Bing.Image, Bitmap).GetPixel(5, 5), Color.Orchid))
+        For Mode = 1 To 3
+            Settings.cmb_wallpaper.SelectedIndex = Mode
+            Assert.AreEqual(If(Mode = 2, "Sans", "Aléatoire"), Settings.cmb_Choice.Items(0))
+            Settings.cmb_Choice.SelectedIndex = 2
+            Assert.That(Near(CType(Settings.PB_Bing.Image, Bitmap).GetPixel(5, 5), Color.Navy), "mode " & Mode)
+        Next
+        UserClick(Settings.btn_change_wallpaper)
+        Assert.That(Near(Pixel(Path.Combine(Work, "WallPaper.jpg"), 5, 5), Color.Navy))
+        Settings.Close()
+        Assert.AreEqual({"3", "2"}, {IniValue("Choix_wallpaper"), IniValue("Choix_Choice")})
+    End Sub
+
 End Class
