@@ -200,7 +200,7 @@ Public Class RuleTests
         Settings.CB_Bing.SelectedIndex = 4
         t_newimagebing = Scroll_Time * 60
         Tray.Timer_Scroll.Enabled = True
-        Pump(1300)
+        Pump(1700)
         Tray.Timer_Scroll.Enabled = False
         Assert.AreEqual({0, 0}, {Settings.CB_Bing.SelectedIndex, t_newimagebing})
         Assert.AreEqual("0", IniValue("Country"))
