@@ -595,6 +595,8 @@ String) As Integer
 
                     Case 4 'plein ecran
                         InitializePictureBox(Image_Bing_Source, Image_Bing_wallpaper)
+                        ' No step is queued for exec_prog to apply, so queue mode applies it here.
+                        If Not b_change_fond_ecran_update Then SetWallpaper_temp()
                     Case 0 'wallpaper standard
                         ' NB_Scrap above 0 uses a scrap layout, and index_Scrap of 0 picks one at
                         ' random from 1 to NB_Scrap.

@@ -220,7 +220,7 @@ Public Class JobTests
         Assert.That(IconIs(Res.ZapBing_Vert))
     End Sub
 
-    ''' <summary>Job 7: with Random on, the timer queues the steps, runs one every sixth second and applies the wallpaper after the last.</summary>
+    ''' <summary>Job 7: with Random on, the timer queues the steps, runs one every sixth second and applies the wallpaper after the last; full screen, queuing none, applies it once drawn.</summary>
     <Test>
     Public Sub Rotation_QueuedStepsThenApplied()
         Clean()
@@ -246,6 +246,12 @@ Public Class JobTests
         Assert.That(File.Exists(Bmp))
         Assert.That(Near(DesktopPixel(Photo.X, Photo.Y), Color.Red))
         Assert.That(IconIs(Res.ZapBing_Vert))
+        ' Full screen queues no step: the timed change reaches the desktop once it is drawn.
+        Settings.cmb_wallpaper.SelectedIndex = 4
+        Assert.That(Near(DesktopPixel(20, 1060), Color.Black))
+        t_wallpaper = Wallpaper_Time * 60
+        Pump(1500)
+        Assert.That(Near(DesktopPixel(20, 1060), Color.Red))
     End Sub
 
     ''' <summary>Job 8: in stack mode with Random on, Cancel starts a new stack with one photo.</summary>
