@@ -417,10 +417,10 @@ String) As Integer
                     s_image_index = xFile_index.GetElementValue("xml/RND", "TAB" & Format(t_rnd_index, "00000"))
                     If t_rnd_index >= nb_images Then t_rnd_index = 0
                 Else
-                    ' s_image_index starts at -1, so the first sequential call reads index 0. It
-                    ' wraps back to 0 once it reaches nb_images.
+                    ' s_image_index starts at -1, so the first sequential call reads index 1. It
+                    ' wraps back to 1 once it has read nb_images.
+                    If s_image_index < 0 Or s_image_index >= nb_images Then s_image_index = 0
                     s_image_index += 1
-                    If s_image_index >= nb_images Then s_image_index = 0
                 End If
                 s_image = xFile_image.GetElementValue("xml/Chemin", "Img" & s_image_index)
                 ' A catalogued file that has disappeared triggers a full rescan. The missing path

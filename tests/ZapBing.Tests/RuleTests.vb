@@ -85,7 +85,7 @@ Public Class RuleTests
         CollectionAssert.AreEqual(Directory.GetFiles(Pictures).OrderBy(Function(f) f, StringComparer.Ordinal), Catalogue())
     End Sub
 
-    ''' <summary>With Random on, each catalogued picture comes once a round, whatever the shuffle.</summary>
+    ''' <summary>With Random on, each catalogued picture comes once a round, whatever the shuffle; in sequence, each in catalogue order.</summary>
     <Test>
     Public Sub RandomPictures_EachOncePerRound()
         Clean()
@@ -103,6 +103,13 @@ Public Class RuleTests
                 CollectionAssert.AreEquivalent(Catalogue(), Shown)
             Next
         Next
+        AutoAleatoire = False : s_image_index = -1
+        Dim InOrder As New List(Of String)
+        For i = 1 To 5
+            InOrder.Add(Rand())
+        Next
+        AutoAleatoire = True
+        CollectionAssert.AreEqual(Catalogue().Concat({Catalogue()(0)}), InOrder)
     End Sub
 
     ''' <summary>A random background, layout or stack spot can be any of them, the last included.</summary>
