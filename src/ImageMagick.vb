@@ -57,16 +57,20 @@ Module ImageMagick
             If nb_change_fond_ecran > 0 Then
                 ' Only one queued step runs per call. The oldest entry (slot 1) is run and waited
                 ' for, the rest shift down, and the array shrinks by one. If the last slot has no
-                ' program, nothing runs and only the count drops.
+                ' program, nothing runs and only the count drops. A step that fails to run is
+                ' dropped all the same, so the queue still reaches its end.
                 If change_fond_ecran(nb_change_fond_ecran).prog <> vbNullString Then
-                    Dim aProcess = New Process()
-                    aProcess.StartInfo.WindowStyle = ProcessWindowStyle.Hidden
-                    aProcess.StartInfo.FileName = change_fond_ecran(1).prog
-                    aProcess.StartInfo.Arguments = change_fond_ecran(1).arguments
-                    aProcess.Start()
-                    aProcess.PriorityClass = ProcessPriorityClass.Idle
-                    aProcess.WaitForExit()
-                    aProcess.Close()
+                    Try
+                        Dim aProcess = New Process()
+                        aProcess.StartInfo.WindowStyle = ProcessWindowStyle.Hidden
+                        aProcess.StartInfo.FileName = change_fond_ecran(1).prog
+                        aProcess.StartInfo.Arguments = change_fond_ecran(1).arguments
+                        aProcess.Start()
+                        aProcess.PriorityClass = ProcessPriorityClass.Idle
+                        aProcess.WaitForExit()
+                        aProcess.Close()
+                    Catch ex As Exception
+                    End Try
                     For i As Integer = 1 To nb_change_fond_ecran - 1
                         change_fond_ecran(i) = change_fond_ecran(i + 1)
                     Next

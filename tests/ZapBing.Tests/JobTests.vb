@@ -252,6 +252,14 @@ Public Class JobTests
         t_wallpaper = Wallpaper_Time * 60
         Pump(1500)
         Assert.That(Near(DesktopPixel(20, 1060), Color.Red))
+        ' A step whose program cannot run is dropped, and the wallpaper applied after the last.
+        File.Delete(Bmp)
+        nb_change_fond_ecran = 1
+        ReDim change_fond_ecran(1)
+        change_fond_ecran(1).prog = Path.Combine(ProgramFolder, "absent.exe")
+        exec_prog()
+        Assert.AreEqual(0, nb_change_fond_ecran)
+        Assert.That(File.Exists(Bmp))
     End Sub
 
     ''' <summary>Job 8: in stack mode with Random on, Cancel starts a new stack with one photo.</summary>
