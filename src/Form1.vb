@@ -161,15 +161,15 @@ Public Class Form1
             IMG_Bing(Nb_IMG_Bing).Fichier = Path
 
             Dim tdate As String()
-            ' Builds a sortable key from the creation time as text. The split expects a space
-            ' between date and time and the date as day/month/year. For example, "25/03/2014
-            ' 08:05:09" becomes "20140325080509".
-            tdate = Split(CDate(IO.File.GetCreationTime(Path)), " ")
+            ' Builds a sortable key from the creation time, written as day/month/year and time
+            ' with fixed widths whatever the culture. For example, "25/03/2014 08:05:09" becomes
+            ' "20140325080509".
+            tdate = Split(IO.File.GetCreationTime(Path).ToString("dd/MM/yyyy HH:mm:ss", Globalization.CultureInfo.InvariantCulture), " ")
             tdate = Split(tdate(0), "/")
             sDate = tdate(2) & tdate(1) & tdate(0)
 
             Dim thdate As String()
-            thdate = Split(CDate(IO.File.GetCreationTime(Path)), " ")
+            thdate = Split(IO.File.GetCreationTime(Path).ToString("dd/MM/yyyy HH:mm:ss", Globalization.CultureInfo.InvariantCulture), " ")
             thdate = Split(thdate(1), ":")
             sHeure = thdate(0) & thdate(1) & thdate(2)
 
@@ -178,8 +178,8 @@ Public Class Form1
             ' Entries start at index 1; index 0 is left empty. The whole list is rescanned after
             ' each addition, so Bing_New_Nom always holds the file with the highest key so far.
             For C = 1 To Nb_IMG_Bing
-                ' This is a string comparison. It only orders by time because every part keeps the
-                ' same width as the culture's date text.
+                ' This is a string comparison. It orders by time because every part keeps its
+                ' width.
                 If (IMG_Bing(C).DateHeure > Bing_New_Date) Then
                     Bing_New_Nom = IMG_Bing(C).Fichier
                     Bing_New_Date = IMG_Bing(C).DateHeure
@@ -231,44 +231,44 @@ Public Class Form1
                             If InStr(txt_Bing.Text, "fr", CompareMethod.Text) Then
                                 If InStr(s, "-FR", CompareMethod.Text) Then
                                     Call Derniere_Image(s)
-                                    ' The copy of s is named after Bing_New_Nom, the newest file
-                                    ' found so far, not after s itself.
+                                    ' Image_Bing names the copy of Bing_New_Nom, the newest file
+                                    ' found so far; s is copied under its own short name.
                                     Image_Bing = Repertorie_Bing & renomer_image_bing(Path.GetFileName(Bing_New_Nom))
-                                    File.Copy(s, Image_Bing)
+                                    File.Copy(s, Repertorie_Bing & renomer_image_bing(Path.GetFileName(s)))
                                 End If
                             End If
                             If InStr(txt_Bing.Text, "jp", CompareMethod.Text) Then
                                 If InStr(s, "-JP", CompareMethod.Text) Then
                                     Call Derniere_Image(s)
                                     Image_Bing = Repertorie_Bing & renomer_image_bing(Path.GetFileName(Bing_New_Nom))
-                                    File.Copy(s, Image_Bing)
+                                    File.Copy(s, Repertorie_Bing & renomer_image_bing(Path.GetFileName(s)))
                                 End If
                             End If
                             If InStr(txt_Bing.Text, "au", CompareMethod.Text) Then
                                 If InStr(s, "-AU", CompareMethod.Text) Then
                                     Call Derniere_Image(s)
                                     Image_Bing = Repertorie_Bing & renomer_image_bing(Path.GetFileName(Bing_New_Nom))
-                                    File.Copy(s, Image_Bing)
+                                    File.Copy(s, Repertorie_Bing & renomer_image_bing(Path.GetFileName(s)))
                                 End If
                             End If
                             If InStr(txt_Bing.Text, "de", CompareMethod.Text) Then
                                 If InStr(s, "-DE", CompareMethod.Text) Then
                                     Call Derniere_Image(s)
                                     Image_Bing = Repertorie_Bing & renomer_image_bing(Path.GetFileName(Bing_New_Nom))
-                                    File.Copy(s, Image_Bing)
+                                    File.Copy(s, Repertorie_Bing & renomer_image_bing(Path.GetFileName(s)))
                                 End If
                             End If
                             If InStr(txt_Bing.Text, "us", CompareMethod.Text) Then
                                 If InStr(s, "-US", CompareMethod.Text) Then
                                     Call Derniere_Image(s)
                                     Image_Bing = Repertorie_Bing & renomer_image_bing(Path.GetFileName(Bing_New_Nom))
-                                    File.Copy(s, Image_Bing)
+                                    File.Copy(s, Repertorie_Bing & renomer_image_bing(Path.GetFileName(s)))
                                 End If
                             End If
                         Else
                             Call Derniere_Image(s)
                             Image_Bing = Repertorie_Bing & renomer_image_bing(Path.GetFileName(Bing_New_Nom))
-                            File.Copy(s, Image_Bing)
+                            File.Copy(s, Repertorie_Bing & renomer_image_bing(Path.GetFileName(s)))
                         End If
                     End If
 

@@ -160,11 +160,17 @@ Public Class JobTests
     ''' <summary>Points of a 1920x1080 desktop inside the photo in every mode, and inside the first photo of a stack wherever spot 0 puts it.</summary>
     ReadOnly Photo As New Point(880, 464), StackPhoto As New Point(830, 570)
 
-    ''' <summary>Job 5: the check button loads the page, then the French picture of the cache is kept, shown, catalogued and made the wallpaper.</summary>
+    ''' <summary>Job 5: the check button loads the page, then the French pictures of the cache are kept and catalogued, and the newest shown and made the wallpaper, under a month/day/year culture too.</summary>
     <Test>
     Public Sub FetchBingPicture_FromTheCache()
         Clean()
         MakePicture(Path.Combine(Cache, "Forest_FR-FR1234_1920x1080[1].jpg"), 1920, 1080, Color.ForestGreen)
+        File.SetLastWriteTime(Path.Combine(Cache, "Forest_FR-FR1234_1920x1080[1].jpg"), New Date(2026, 2, 1, 10, 0, 0))
+        ' An older one, found after it (a subfolder comes after the files).
+        MakePicture(Path.Combine(Cache, "Vieux", "Older_FR-FR1111_1920x1080[1].jpg"), 1920, 1080, Color.Navy)
+        File.SetLastWriteTime(Path.Combine(Cache, "Vieux", "Older_FR-FR1111_1920x1080[1].jpg"), New Date(2026, 1, 2, 9, 0, 0))
+        Dim Culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-US")
         MakePicture(Path.Combine(Cache, "Lake_DE-DE55_1920x1080[1].jpg"), 1920, 1080, Color.Navy)
         MakePicture(Path.Combine(Cache, "Small_FR-FR9_400x300[1].jpg"), 400, 300, Color.Pink)
         Start()
@@ -174,9 +180,10 @@ Public Class JobTests
         Pump(2500)
         Assert.That(Settings.TSP_Timer.Value > 1)
         Fetch()
+        Threading.Thread.CurrentThread.CurrentCulture = Culture
         Dim Kept As String = Pictures & "1234_1920x1080.jpg"
-        CollectionAssert.AreEqual({Kept}, Directory.GetFiles(Pictures))
-        CollectionAssert.AreEqual({Kept}, Catalogue())
+        CollectionAssert.AreEquivalent({Pictures & "1111_1920x1080.jpg", Kept}, Directory.GetFiles(Pictures))
+        CollectionAssert.AreEqual({Pictures & "1111_1920x1080.jpg", Kept}, Catalogue())
         Assert.That(Near(CType(Settings.PB_Bing.Image, Bitmap).GetPixel(960, 540), Color.ForestGreen))
         Assert.AreEqual({"Terminé", "0"}, {Settings.TSSL_Timer.Text, CStr(Settings.TSP_Timer.Value)})
         Assert.AreEqual(New Size(1920, 1080), SizeOf(Path.Combine(Work, "WallPaper.bmp")))
