@@ -4,14 +4,13 @@ Public Class Form3
     Private Sub Form3_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
 
 
-        ' One Try covers the whole load, so the first failing step silently stops every later step
-        ' (timers, folders, window state).
-        Try
+        ' A failing step is skipped and the load goes on with the next one, so the later steps
+        ' (timers, folders, window state) still run.
+        On Error Resume Next
 
             Dim Applifullname As String = Environment.GetCommandLineArgs()(0)
             ' Everything before the last directory separator of the launch path is the program
-            ' folder; a path without one makes Substring throw, and the empty Catch below then skips
-            ' the whole load.
+            ' folder; a path without one makes Substring throw, and exedir is left unset.
             exedir = Applifullname.Substring(0, Applifullname.LastIndexOf(Path.DirectorySeparatorChar))
             Utilisateur = System.Environment.UserName
             Me.Visible = False
@@ -168,8 +167,6 @@ Public Class Form3
             ' already passes it and switches region at once (15 minutes: 900, then 901 > 900).
             t_newimagebing = Scroll_Time * 60 'faire  X minutes
             Timer_Wallpaper.Enabled = True
-        Catch ex As Exception
-        End Try
     End Sub
 
     ''' <summary>

@@ -33,6 +33,12 @@ Public Class JobTests
         Assert.That(Settings.Visible)
         Assert.AreEqual("Vérification auto", Settings.chk_AutoCheck.Text)
         Assert.That(Tray.Timer_Wallpaper.Enabled And Tray.Timer_Scroll.Enabled)
+
+        ' A pictures folder that cannot be made stops none of the later steps.
+        File.WriteAllText(Path.Combine(ZapWallPaper, "fichier"), "")
+        ecrireINI(Ini, Utilisateur, "Destination", Path.Combine(ZapWallPaper, "fichier", "Bing") & Path.DirectorySeparatorChar)
+        Start(KeepTimers:=True)
+        Assert.That(Settings.Visible And Tray.Timer_Wallpaper.Enabled)
         Quiet()
     End Sub
 
