@@ -218,6 +218,7 @@ Public Class Form1
                     ' The image's real size is read from the image itself: a hidden AutoSize
                     ' PictureBox does not take it on every host (Mono's stays as designed).
                     PB_reel.SizeMode = PictureBoxSizeMode.AutoSize
+                    If PB_reel.Image IsNot Nothing Then PB_reel.Image.Dispose()
                     PB_reel.Image = System.Drawing.Bitmap.FromFile(s)
                     nWidth = PB_reel.Image.Width
                     nHeight = PB_reel.Image.Height
@@ -298,9 +299,11 @@ Public Class Form1
             ' A missing file leaves the current preview unchanged; other errors are shown in a
             ' message box.
             If File.Exists(Path) Then
-                Dim Fs As New FileStream(Path, FileMode.Open)
-                PB_Bing.Image = System.Drawing.Bitmap.FromStream(Fs)
-                Fs.Dispose()
+                ' The preview gets a copy, since a picture read from a stream needs the stream
+                ' for as long as it lives.
+                Using Fs As New FileStream(Path, FileMode.Open), Img As Image = System.Drawing.Bitmap.FromStream(Fs)
+                    PB_Bing.Image = New Bitmap(Img)
+                End Using
             End If
 
         Catch
@@ -381,6 +384,7 @@ Public Class Form1
             Else
                 SubKey.DeleteValue(Application.ProductName)
             End If
+            SubKey.Close()
         Catch
         End Try
     End Sub

@@ -216,6 +216,8 @@ Module ImageMagick
                 Dim newImage As New Bitmap(iLargeur, iHauteur)
                 Dim g = Graphics.FromImage(newImage)
                 g.DrawImage(originalImage, 0, 0, iLargeur, iHauteur)
+                g.Dispose()
+                originalImage.Dispose()
                 .PictureBox2.Left = 5
                 .PictureBox2.Top = 5
                 .PictureBox2.SizeMode = PictureBoxSizeMode.StretchImage

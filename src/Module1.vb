@@ -647,6 +647,7 @@ String) As Integer
             Regkey = Registry.CurrentUser.OpenSubKey("Control Panel\\Desktop", True)
             Regkey.SetValue("WallpaperStyle", "1")
             Regkey.SetValue("TileWallpaper", "0")
+            Regkey.Close()
 
 
             Dim img As Image
@@ -711,6 +712,7 @@ String) As Integer
             Dim cropImage As Bitmap = New Bitmap(imagefinalelargeur, imagefinalehauteur)
             Dim g As Graphics = Graphics.FromImage(cropImage)
             g.DrawImage(sourceImage, 0, 0, imagefinalelargeur, imagefinalehauteur)
+            g.Dispose()
             Form6.PictureBox2.Left = 5
             Form6.PictureBox2.Top = 5
             Form6.PictureBox2.SizeMode = PictureBoxSizeMode.StretchImage
@@ -720,7 +722,7 @@ String) As Integer
             ' The destination gets BMP data even though its name ends in .jpg. Image.FromFile
             ' reads it by content.
             Form6.PictureBox2.Image.Save(FichierDestination, Imaging.ImageFormat.Bmp)
-            sourceImage = Nothing
+            sourceImage.Dispose()
             cropImage = Nothing
             Form6.PictureBox1.Image.Dispose()
             Form6.PictureBox2.Image.Dispose()
