@@ -789,9 +789,10 @@ String) As Integer
             ' Catalogue paths are stored from index 1 up, and slot 0 of fichier is never filled.
             ' The array grows by one for every match.
             For Each s In IO.Directory.GetFiles(ipath, "*", SO)
-                ' Contains is case-sensitive, which is why ftype lists each extension in both
-                ' upper and lower case.
-                If ftype.Contains(IO.Path.GetExtension(s)) Then
+                ' The match is case-sensitive, which is why ftype lists each extension in both
+                ' upper and lower case. Part 0 of the split is the empty text before the first dot,
+                ' so a file without an extension, or with part of one, matches nothing.
+                If Array.IndexOf(Split(ftype, "."), Mid(IO.Path.GetExtension(s), 2)) > 0 Then
                     nb_images += 1
                     ReDim Preserve fichier(nb_images)
                     fichier(nb_images) = s
@@ -834,7 +835,8 @@ String) As Integer
             Form3.ntInc.Text = "ZapBing [" & nb_images & "]"
 
         Catch ex As Exception
-
+            ' A rescan that fails leaves the saved catalogue in force, its count included.
+            Charger_Configuration()
         End Try
 
     End Sub
