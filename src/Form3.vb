@@ -25,15 +25,15 @@ Public Class Form3
                 'ON CREER
 
                 ecrireINI(Fich_Config_INI, Utilisateur, "Language", "Fr")
-                ecrireINI(Fich_Config_INI, Utilisateur, "AutoStart", CStr(0))
-                ecrireINI(Fich_Config_INI, Utilisateur, "StartMin", CStr(0))
-                ecrireINI(Fich_Config_INI, Utilisateur, "AutoCheck", CStr(1))
-                ecrireINI(Fich_Config_INI, Utilisateur, "ScrollTime", CStr(15))
-                ecrireINI(Fich_Config_INI, Utilisateur, "Wallpaper", CStr(1))
-                ecrireINI(Fich_Config_INI, Utilisateur, "Random", CStr(0))
-                ecrireINI(Fich_Config_INI, Utilisateur, "WallPaperTime", CStr(1))
-                ecrireINI(Fich_Config_INI, Utilisateur, "Choix_wallpaper", CStr(0))
-                ecrireINI(Fich_Config_INI, Utilisateur, "Choix_Choice", CStr(14))
+                ecrireINI(Fich_Config_INI, Utilisateur, "AutoStart", 0)
+                ecrireINI(Fich_Config_INI, Utilisateur, "StartMin", 0)
+                ecrireINI(Fich_Config_INI, Utilisateur, "AutoCheck", 1)
+                ecrireINI(Fich_Config_INI, Utilisateur, "ScrollTime", 15)
+                ecrireINI(Fich_Config_INI, Utilisateur, "Wallpaper", 1)
+                ecrireINI(Fich_Config_INI, Utilisateur, "Random", 0)
+                ecrireINI(Fich_Config_INI, Utilisateur, "WallPaperTime", 1)
+                ecrireINI(Fich_Config_INI, Utilisateur, "Choix_wallpaper", 0)
+                ecrireINI(Fich_Config_INI, Utilisateur, "Choix_Choice", 14)
 
             End If
 
@@ -43,7 +43,7 @@ Public Class Form3
             'AutoStart
             AutoStart = string_boolean(lireINI(Fich_Config_INI, Utilisateur, "AutoStart"))
             'index_Adresse_Bing
-            index_Adresse_Bing = string_integer((lireINI(Fich_Config_INI, Utilisateur, "Country")))
+            index_Adresse_Bing = string_integer(lireINI(Fich_Config_INI, Utilisateur, "Country"))
             ' Five regions, indexes 0 to 4, matching the wrap in Timer_Scroll_Tick; any other
             ' stored value falls back to the first region.
             If index_Adresse_Bing < 0 Or index_Adresse_Bing > 4 Then
@@ -57,7 +57,7 @@ Public Class Form3
                 Timer_Scroll.Enabled = False
             End If
             'ScrollTime
-            Scroll_Time = string_integer((lireINI(Fich_Config_INI, Utilisateur, "ScrollTime")))
+            Scroll_Time = string_integer(lireINI(Fich_Config_INI, Utilisateur, "ScrollTime"))
             ' Zero, negative or unreadable minutes fall back to 5 minutes.
             If Not Scroll_Time > 0 Then
                 Scroll_Time = 5
@@ -65,7 +65,7 @@ Public Class Form3
             'Wallpaper
             Wallpaper = string_boolean(lireINI(Fich_Config_INI, Utilisateur, "Wallpaper"))
             'WallpaperTime
-            Wallpaper_Time = string_integer((lireINI(Fich_Config_INI, Utilisateur, "WallpaperTime")))
+            Wallpaper_Time = string_integer(lireINI(Fich_Config_INI, Utilisateur, "WallpaperTime"))
             ' Same fallback to 5 minutes for the wallpaper interval.
             If Not Wallpaper_Time > 0 Then
                 Wallpaper_Time = 5
@@ -139,19 +139,19 @@ Public Class Form3
             chargerFond()
 
 
-            Choix_wallpaper = string_integer((lireINI(Fich_Config_INI, Utilisateur, "Choix_wallpaper")))
+            Choix_wallpaper = string_integer(lireINI(Fich_Config_INI, Utilisateur, "Choix_wallpaper"))
             ' The single Choix_Choice value goes to index_Scrap for 0 and to index_Fond for 1 to
             ' 3; any other value leaves both unchanged.
             Select Case Choix_wallpaper
 
                 Case 0
-                    index_Scrap = string_integer((lireINI(Fich_Config_INI, Utilisateur, "Choix_Choice")))
+                    index_Scrap = string_integer(lireINI(Fich_Config_INI, Utilisateur, "Choix_Choice"))
                 Case 1
-                    index_Fond = string_integer((lireINI(Fich_Config_INI, Utilisateur, "Choix_Choice")))
+                    index_Fond = string_integer(lireINI(Fich_Config_INI, Utilisateur, "Choix_Choice"))
                 Case 2
-                    index_Fond = string_integer((lireINI(Fich_Config_INI, Utilisateur, "Choix_Choice")))
+                    index_Fond = string_integer(lireINI(Fich_Config_INI, Utilisateur, "Choix_Choice"))
                 Case 3
-                    index_Fond = string_integer((lireINI(Fich_Config_INI, Utilisateur, "Choix_Choice")))
+                    index_Fond = string_integer(lireINI(Fich_Config_INI, Utilisateur, "Choix_Choice"))
             End Select
             StartMin = string_boolean(lireINI(Fich_Config_INI, Utilisateur, "StartMin"))
 
