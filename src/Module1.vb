@@ -693,15 +693,15 @@ String) As Integer
             Dim imagefinalelargeur As Integer
             Dim imagefinalehauteur As Integer
             'ratio de l'écran et de l'image
-            Dim ratiolargeur As Double
-            ratiolargeur = (System.Windows.Forms.Screen.PrimaryScreen.Bounds.Width / System.Windows.Forms.Screen.PrimaryScreen.Bounds.Height)
-            Dim ratiohauteur As Double
-            ratiohauteur = imagesourcelargeur / imagesourcehauteur
+            Dim ratioecran As Double
+            ratioecran = (System.Windows.Forms.Screen.PrimaryScreen.Bounds.Width / System.Windows.Forms.Screen.PrimaryScreen.Bounds.Height)
+            Dim ratioimage As Double
+            ratioimage = imagesourcelargeur / imagesourcehauteur
 
             ' Scales the image so it covers the whole primary screen, matching the screen side
             ' that leaves the other side at least as large. For example, a 1920x1200 image (ratio
             ' 1.6) on a 1920x1080 screen (ratio 1.78) becomes 1920x1200.
-            If ratiohauteur > ratiolargeur Then
+            If ratioimage > ratioecran Then
                 imagefinalehauteur = System.Windows.Forms.Screen.PrimaryScreen.Bounds.Height
                 imagefinalelargeur = imagefinalehauteur * imagesourcelargeur / imagesourcehauteur
             Else
