@@ -2,11 +2,11 @@ Imports System.Xml
 Imports Microsoft.Win32
 Imports Res = ZapBing.My.Resources.Resources
 
-''' <summary>One test a job of shared/JOBS.md, each from its real start.</summary>
+''' <summary>One test for each job the program does, each from its real start.</summary>
 <TestFixture>
 Public Class JobTests
 
-    ''' <summary>Job 1: the first start writes the defaults, catalogues the pictures and loads the layouts and backgrounds.</summary>
+    ''' <summary>The first start writes the defaults, catalogues the pictures and loads the layouts and backgrounds.</summary>
     <Test>
     Public Sub Start_FirstRun()
         Clean()
@@ -42,7 +42,7 @@ Public Class JobTests
         Quiet()
     End Sub
 
-    ''' <summary>Job 2: each setting saved by its control, read back at the next start.</summary>
+    ''' <summary>Each setting saved by its control, read back at the next start.</summary>
     <Test>
     Public Sub Settings_SavedAndShownAfterRestart()
         Clean()
@@ -86,7 +86,7 @@ Public Class JobTests
         End With
     End Sub
 
-    ''' <summary>Job 3: the best configuration button sets and saves the recommended values.</summary>
+    ''' <summary>The best configuration button sets and saves the recommended values.</summary>
     <Test>
     Public Sub BestConfiguration_SetsAndSaves()
         Clean()
@@ -103,7 +103,7 @@ Public Class JobTests
         Assert.That(IconIs(Res.ZapBing_Vert))
     End Sub
 
-    ''' <summary>Job 4: the folder picked in the dialog is saved and catalogued anew.</summary>
+    ''' <summary>The folder picked in the dialog is saved and catalogued anew.</summary>
     <Test>
     Public Sub DestinationFolder_SavedAndCatalogued()
         Clean()
@@ -119,7 +119,7 @@ Public Class JobTests
         CollectionAssert.AreEqual({Path.Combine(Other, "sous", "y.png"), Path.Combine(Other, "x.jpg")}, Catalogue())
     End Sub
 
-    ''' <summary>Job 10: the language menu relabels the windows, ticks its item and is saved.</summary>
+    ''' <summary>The language menu relabels the windows, ticks its item and is saved.</summary>
     <Test>
     Public Sub Language_RelabelsAndSaves()
         Clean()
@@ -134,7 +134,7 @@ Public Class JobTests
         Assert.AreEqual({"De", "3"}, {IniValue("Language"), IniValue("Country")})
     End Sub
 
-    ''' <summary>Job 11: Open shows the settings, About the localized about box; Minimise and closing save the choice and hide.</summary>
+    ''' <summary>Open shows the settings, About the localized about box; Minimise and closing save the choice and hide.</summary>
     <Test>
     Public Sub TrayMenu_OpenAboutAndHide()
         Clean()
@@ -166,7 +166,7 @@ Public Class JobTests
     ''' <summary>Points of a 1920x1080 desktop inside the photo in every mode, and inside the first photo of a stack wherever spot 0 puts it.</summary>
     ReadOnly Photo As New Point(880, 464), StackPhoto As New Point(830, 570)
 
-    ''' <summary>Job 5: the check button loads the page, then the French pictures of the cache are kept and catalogued, and the newest shown and made the wallpaper, under a month/day/year culture too.</summary>
+    ''' <summary>The check button loads the page, then the French pictures of the cache are kept and catalogued, and the newest shown and made the wallpaper, under a month/day/year culture too.</summary>
     <Test>
     Public Sub FetchBingPicture_FromTheCache()
         Clean()
@@ -197,7 +197,7 @@ Public Class JobTests
         Assert.That(IconIs(Res.ZapBing_Bleu))
     End Sub
 
-    ''' <summary>Job 6: the change button composes the picture in each mode and makes it the desktop; with Random on, each catalogued picture in turn.</summary>
+    ''' <summary>The change button composes the picture in each mode and makes it the desktop; with Random on, each catalogued picture in turn.</summary>
     <Test>
     Public Sub ChangeWallpaper_EachMode()
         Clean()
@@ -233,7 +233,7 @@ Public Class JobTests
         Assert.That(IconIs(Res.ZapBing_Vert))
     End Sub
 
-    ''' <summary>Job 7: with Random on, the timer queues the steps, runs one every sixth second and applies the wallpaper after the last; full screen, queuing none, applies it once drawn.</summary>
+    ''' <summary>With Random on, the timer queues the steps, runs one every sixth second and applies the wallpaper after the last; full screen, queuing none, applies it once drawn.</summary>
     <Test>
     Public Sub Rotation_QueuedStepsThenApplied()
         Clean()
@@ -275,7 +275,7 @@ Public Class JobTests
         Assert.That(File.Exists(Bmp))
     End Sub
 
-    ''' <summary>Job 8: in stack mode with Random on, Cancel starts a new stack with one photo.</summary>
+    ''' <summary>In stack mode with Random on, Cancel starts a new stack with one photo.</summary>
     <Test>
     Public Sub RebuildStack_CancelStartsWithOne()
         Clean()
@@ -292,7 +292,7 @@ Public Class JobTests
         Assert.That(Near(Pixel(Wallpaper, StackPhoto.X, StackPhoto.Y), Color.Red))
     End Sub
 
-    ''' <summary>Job 9: a picked layout or background shows in the preview, is used by the next wallpaper and saved.</summary>
+    ''' <summary>A picked layout or background shows in the preview, is used by the next wallpaper and saved.</summary>
     <Test>
     Public Sub ChoiceList_PreviewUseAndSave()
         Clean()
