@@ -164,12 +164,13 @@ Public Class Form1
             ' Builds a sortable key from the creation time, written as day/month/year and time
             ' with fixed widths whatever the culture. For example, "25/03/2014 08:05:09" becomes
             ' "20140325080509".
-            tdate = Split(IO.File.GetCreationTime(Path).ToString("dd/MM/yyyy HH:mm:ss", Globalization.CultureInfo.InvariantCulture), " ")
+            Dim sCreation As String = IO.File.GetCreationTime(Path).ToString("dd/MM/yyyy HH:mm:ss", Globalization.CultureInfo.InvariantCulture)
+            tdate = Split(sCreation, " ")
             tdate = Split(tdate(0), "/")
             sDate = tdate(2) & tdate(1) & tdate(0)
 
             Dim thdate As String()
-            thdate = Split(IO.File.GetCreationTime(Path).ToString("dd/MM/yyyy HH:mm:ss", Globalization.CultureInfo.InvariantCulture), " ")
+            thdate = Split(sCreation, " ")
             thdate = Split(thdate(1), ":")
             sHeure = thdate(0) & thdate(1) & thdate(2)
 
